@@ -106,6 +106,11 @@ Public Class TrimOptimizasyonYoneticisi
     Dim SS_TRIM(0 To 250), ET0_TRIM(0 To 250, 0 To 20)
     Dim NKB(0 To 2) As Single, TRIMKB(0 To 2, 0 To 10) As Single
     Dim RJ(0 To 500) As Single, RKT(0 To 500) As Single, RKQ(0 To 500) As Single, PE(0 To 20) As Single, VS(0 To 20) As Single
+    ''' <summary>
+    ''' The calm-water Pe of the condition in hand, kept apart from PE, which takes the added
+    ''' powers speed by speed.
+    ''' </summary>
+    Dim PE_SAKIN(0 To 20) As Single
     Dim WFT(0 To 20), THDF(0 To 20), ETAR(0 To 20)
     Dim TRIM_DURUM_ACIKLAMASI(0 To 100) As String
 
@@ -666,6 +671,7 @@ Public Class TrimOptimizasyonYoneticisi
         ' value read into SS_TRIM.
         l = l + 1
         For k = 1 To NTRIM
+            TRIM_DURUM_ACIKLAMASI(k) = fileLines(l).Trim()
             l = l + 1
             words = DataParse.ParseLine(fileLines(l), DelimRetOrFeed)
             DEP_TRIM(k) = Single.Parse(words(0), NumberF)
@@ -798,6 +804,7 @@ Public Class TrimOptimizasyonYoneticisi
 
         For M = 1 To NVS
             VS(M) = VS_TRIM(1, M)
+            WFT(M) = WFT_TRIM(1, M)
         Next M
 
         '*********************************************************************************************
@@ -850,6 +857,7 @@ Public Class TrimOptimizasyonYoneticisi
 
                 VS(M) = VS_TRIM(k, M)
                 PE(M) = PE_TRIM(k, M)
+                PE_SAKIN(M) = PE(M)
                 WFT(M) = WFT_TRIM(k, M)
                 THDF(M) = THDF_TRIM(k, M)
                 ETAR(M) = ETAR_TRIM(k, M)
@@ -926,7 +934,7 @@ Public Class TrimOptimizasyonYoneticisi
                             ' or minus current (choice 1). The difference from Pe at ship speed is
                             ' the added power.
                             VCURRENT = VS(I) + input.AkintiHizi              'AKINTI HIZ BELİRLENMESİ
-                            Call Interpolasyon.Parabolik(NVS, VS, PE, VCURRENT, PE_CURRENT_1, 1)
+                            Call Interpolasyon.Parabolik(NVS, VS, PE_SAKIN, VCURRENT, PE_CURRENT_1, 1)
                         ElseIf input.AkintiEtkisi = 1 Then
                             If Abs(input.AkintiHizi) > 0.5 Then
                                 Msg = "Akıntı hızının olumlu olması durumunda değerin 0.5 knot dan fazla girilmesi hesaplamada probleme yol açmaktadır. Bu durumda olumlu akıntı etkisi hızı 0.5 knot olarak sabitlenmiştir. 0.5 knot hızdan fazla olumlu akıntı etkisinin gemi hızı içinde değerlendirilmesi daha uygun olacaktır.  Devam için ENTER tuşuna basın veya YES butonuna basın."
@@ -938,7 +946,7 @@ Public Class TrimOptimizasyonYoneticisi
                                 input.AkintiHizi = 0.5
                             End If
                             VCURRENT = VS(I) - input.AkintiHizi              'AKINTI HIZ BELİRLENMESİ
-                            Call Interpolasyon.Parabolik(NVS, VS, PE, VCURRENT, PE_CURRENT_1, 1)
+                            Call Interpolasyon.Parabolik(NVS, VS, PE_SAKIN, VCURRENT, PE_CURRENT_1, 1)
                         End If
                         PE_CURRENT = PE_CURRENT_1 - PE(I)
                     End If

@@ -55,12 +55,12 @@ Public Class Interpolasyon
                 Y = YY(IL)
             Else
 
-                'SINIRLARDA (KULLANILMIYOR HATA DOLAYISYLA)
+                'SINIRLARDA
                 If IL = 1 Then A = XX(2) : B = YY(2) : C = XX(1) - A : BOL = YY(1) : DEG = XX(3) - A : AA = YY(3)
                 If IL = N - 1 Then A = XX(N - 1) : B = YY(N - 1) : C = XX(N - 2) - A : BOL = YY(N - 2) : DEG = XX(N) - A : AA = YY(N)
 
                 'ICERDEKI NOKTALAR
-                If IL < N - 1 Then A = XX(IL) : B = YY(IL) : C = XX(IL - 1) - A : BOL = YY(IL - 1) : DEG = XX(IL + 1) - A : AA = YY(IL + 1)
+                If IL > 1 And IL < N - 1 Then A = XX(IL) : B = YY(IL) : C = XX(IL - 1) - A : BOL = YY(IL - 1) : DEG = XX(IL + 1) - A : AA = YY(IL + 1)
 
                 'EGIMLERIN ORTALAMASI
                 If ISEC = 1 Then
