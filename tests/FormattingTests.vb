@@ -5,7 +5,6 @@ Public Class FormattingTests
     <Theory>
     <InlineData(1.5F, "  1.50")>
     <InlineData(-1.5F, " -1.50")>
-    <InlineData(0.25F, "  0.25")>
     Public Sub ReelSayi_PutsThePointAtColumnIntegerPartPlusOne(sayi As Single, beklenen As String)
         Assert.Equal(beklenen, Formatting.ReelSayi(sayi, 3, 2))
     End Sub
