@@ -1,7 +1,10 @@
 Public Class TrimOptimizasyonYoneticisiTests
 
-    Private Shared Function Sayi(s As String) As Double
-        Return Double.Parse(s, CultureInfo.InvariantCulture)
+    Private Shared ReadOnly IsDosyalari As String() = {"PROPULSION.OUT", "PROPULSION.TMP", "PROPULSION_TRIM.OUT"}
+
+    ' The numbers of one line of a work file.
+    Private Shared Function Sayilar(satir As String) As Double()
+        Return satir.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(w) Double.Parse(w, CultureInfo.InvariantCulture)).ToArray()
     End Function
 
     ''' <summary>
@@ -12,10 +15,10 @@ Public Class TrimOptimizasyonYoneticisiTests
         ayar(yonetici.input)
         yonetici.Init()
         Dim satirlar As String() = File.ReadAllLines("PROPULSION_TRIM.OUT")
-        Dim nvs As Integer = CInt(satirlar(0).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(1))
+        Dim nvs As Integer = CInt(Sayilar(satirlar(0))(1))
         Dim sonuc As New Dictionary(Of Integer, Double())
         For i As Integer = 4 To 3 + nvs
-            Dim s As Double() = satirlar(i).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(AddressOf Sayi).ToArray()
+            Dim s As Double() = Sayilar(satirlar(i))
             sonuc(CInt(s(0))) = s
         Next
         Return sonuc
@@ -28,12 +31,12 @@ Public Class TrimOptimizasyonYoneticisiTests
 
     <Fact>
     Public Sub Init_WritesTheWorkFilesAndSetsTheLimits()
-        For Each f As String In {"PROPULSION.OUT", "PROPULSION.TMP", "PROPULSION_TRIM.OUT"}
+        For Each f As String In IsDosyalari
             File.Delete(f)
         Next
         Dim yonetici As New TrimOptimizasyonYoneticisi()
         yonetici.Init()
-        For Each f As String In {"PROPULSION.OUT", "PROPULSION.TMP", "PROPULSION_TRIM.OUT"}
+        For Each f As String In IsDosyalari
             Assert.True(File.Exists(f), f)
         Next
         Dim l As TrimOptimizasyonLimitleri = yonetici.limitler
@@ -48,7 +51,7 @@ Public Class TrimOptimizasyonYoneticisiTests
         Dim i As Integer = Array.FindIndex(satirlar, Function(s) s.Contains("Eta0")) + 1
         Dim sayac As Integer = 0
         Do While satirlar(i).Trim() <> ""
-            Dim s As Double() = satirlar(i).Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(AddressOf Sayi).ToArray()
+            Dim s As Double() = Sayilar(satirlar(i))
             Assert.Equal(s(2) * s(1) / (2 * Math.PI * s(3) / 10), s(4), 0.0005)
             sayac += 1
             i += 1
