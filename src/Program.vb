@@ -22,11 +22,12 @@ Module Program
 
         Dim o As TrimOptimizasyonOutput = yonetici.output
         Dim s As TrimOptimizasyonLimitleri = yonetici.limitler
-        Console.WriteLine("MEVCUT  : Ortalama draft[m]=" + Formatting.ReelSayi(o.DraftOrtMevcut, 2, 2) + "  Trim[m]=" + Formatting.ReelSayi(o.TrimMevcut, 2, 2) + "  Pb[kW]=" + Formatting.ReelSayi(o.PbMevcut, 5, 1))
+        Console.WriteLine("MEVCUT  : Ortalama draft[m]=" + Formatting.ReelSayi(o.DraftOrtMevcut, 2, 2) + "  Draft AP[m]=" + Formatting.ReelSayi(o.DraftAPMevcut, 2, 2) + "  Draft FP[m]=" + Formatting.ReelSayi(o.DraftFPMevcut, 2, 2) + "  Trim[m]=" + Formatting.ReelSayi(o.TrimMevcut, 2, 2) + "  Pb[kW]=" + Formatting.ReelSayi(o.PbMevcut, 5, 1))
         Console.WriteLine("OPTIMUM : Trim[m]=" + Formatting.ReelSayi(o.TrimOptimum, 2, 2) + "  Draft AP[m]=" + Formatting.ReelSayi(o.DraftAPOptimum, 2, 2) + "  Draft FP[m]=" + Formatting.ReelSayi(o.DraftFPOptimum, 2, 2) + "  Pb[kW]=" + Formatting.ReelSayi(o.PbOptimum, 5, 1))
         Console.WriteLine("KAZANC  : [kW]=" + Formatting.ReelSayi(o.KazancKW, 5, 1) + "  [%]=" + Formatting.ReelSayi(o.KazancKWYuzde * 100, 3, 2))
         Console.WriteLine("SQUAT   : Mevcut[m]=" + Formatting.ReelSayi(o.Squat_Max_Mevcut, 2, 3) + "  Optimum[m]=" + Formatting.ReelSayi(o.Squat_Max_Optimum, 2, 3))
         Console.WriteLine("PD[kW]  : Akinti=" + Formatting.ReelSayi(o.PD_ISTENEN(1), 5, 1) + "  Ruzgar=" + Formatting.ReelSayi(o.PD_ISTENEN(2), 5, 1) + "  Deniz=" + Formatting.ReelSayi(o.PD_ISTENEN(3), 5, 1))
+        Console.WriteLine("RUZGAR  : Hiz[m/s]=" + Formatting.ReelSayi(o.RuzgarHizi, 2, 2))
         Console.WriteLine("  Trim[m]    Pb[kW]")
         For i As Integer = 1 To o.NT
             Console.WriteLine(Formatting.ReelSayi(o.TrimVerileri(i), 4, 2) + Formatting.Bosluk(2) + Formatting.ReelSayi(o.PbVerileri(i), 6, 1))

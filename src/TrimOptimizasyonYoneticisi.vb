@@ -366,12 +366,21 @@ Public Class TrimOptimizasyonYoneticisi
 
         Next k
 
+        ' Pb over half trim and mean draught at the requested speed, as a Tecplot file.
+        Graph_File_Name = "PB_TRIM.PLT"
+        Graph_Title = "Pb - Trim - Ortalama Draft"
+        Graph_Header = "Vs=" + Str(input.Vs) + " knot"
+        TecplotHelper.PlotFunction(NT, NTORT, XX, YY, FNXY, Graph_File_Name, Graph_Title, "Pb(kW)", Graph_Header)
+
         '*** MEVCUT DURUMDA VERİLERİ OKU **************************************************************************************
         '********************************************************************************************************************
         Ta_Mevcut = input.DraftAP
         Tf_Mevcut = input.DraftFP
         TORT_Mevcut = (Tf_Mevcut + Ta_Mevcut) / 2
         output.DraftOrtMevcut = TORT_Mevcut
+        output.DraftAPMevcut = Ta_Mevcut
+        output.DraftFPMevcut = Tf_Mevcut
+        output.RuzgarHizi = input.RuzgarHizi
 
         ' Full trim is forward minus aft, positive by the head, e.g. AP 10.0 m and FP 9.0 m give
         ' -1.0 m.
@@ -413,13 +422,6 @@ Public Class TrimOptimizasyonYoneticisi
         '********************************************************************************************************************
         Trim_Optimum = input.OptTrim / 2
 
-        output.TrimOptimum = Trim_Optimum * 2
-
-        ' The present mean draught is kept and the trim is split equally. Mean 9.5 m with trim
-        ' -1.0 m gives AP 10.0 m and FP 9.0 m.
-        output.DraftAPOptimum = output.DraftOrtMevcut - output.TrimOptimum / 2
-        output.DraftFPOptimum = output.DraftOrtMevcut + output.TrimOptimum / 2
-
         '       ******** Girilen trim degeri kontrolü ************
 
         If Trim_Optimum < -TRIM_MIKTAR(1) Or Trim_Optimum > -TRIM_MIKTAR(NT) Then
@@ -431,7 +433,15 @@ Public Class TrimOptimizasyonYoneticisi
             Title_MsgBox = "E9 hucresi trim degeri giris hatasi"
 
             Response = MsgBox(Msg, Style, Title_MsgBox)
+            Trim_Optimum = 0
         End If
+
+        output.TrimOptimum = Trim_Optimum * 2
+
+        ' The present mean draught is kept and the trim is split equally. Mean 9.5 m with trim
+        ' -1.0 m gives AP 10.0 m and FP 9.0 m.
+        output.DraftAPOptimum = output.DraftOrtMevcut - output.TrimOptimum / 2
+        output.DraftFPOptimum = output.DraftOrtMevcut + output.TrimOptimum / 2
 
         '**********************************************************************************
         '*** Optimum PB bul
