@@ -30,14 +30,14 @@ Public Class ProgramTests
         ' The table runs from its heading to the limits; its rows at the present and optimum
         ' trims hold their Pb.
         Dim bas As Integer = Array.FindIndex(satirlar, Function(s) s.Contains("Trim[m]    Pb[kW]"))
-        Dim tablo = satirlar.Skip(bas + 1).TakeWhile(Function(s) Not s.StartsWith("LIMITLER")).Select(Function(s) s.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(w) Double.Parse(w, CultureInfo.InvariantCulture)).ToArray()).ToArray()
+        Dim tablo = satirlar.Skip(bas + 1).TakeWhile(Function(s) Not s.StartsWith("LIMITLER")).Select(AddressOf TrimOptimizasyonYoneticisiTests.Sayilar).ToArray()
         Assert.Equal(5, tablo.Length)
         Assert.Equal(mevcut(4), tablo.Single(Function(r) r(0) = mevcut(3))(1), 0.05)
         Assert.Equal(optimum(3), tablo.Single(Function(r) r(0) = optimum(0))(1), 0.05)
 
         ' The plot holds, in condition order, each condition's Pb at the default 14 kn, a
         ' tabulated speed, over the trims and the mean draughts.
-        Dim pb As Double() = File.ReadAllLines("PROPULSION_TRIM.OUT").Select(Function(s) s.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(w) w.Length > 9 AndAlso w(0) = "14").Select(Function(w) Double.Parse(w(9), CultureInfo.InvariantCulture)).ToArray()
+        Dim pb As Double() = File.ReadAllLines("PROPULSION_TRIM.OUT").Where(Function(s) s.StartsWith(" 14 ")).Select(Function(s) TrimOptimizasyonYoneticisiTests.Sayilar(s)(9)).ToArray()
         Dim ntort As Integer = pb.Length \ tablo.Length
         Dim plot As String() = File.ReadAllLines("PB_TRIM.PLT")
         Assert.Equal("ZONE N= " & pb.Length & ", E= " & (tablo.Length - 1) * (ntort - 1) & ", F=FEPOINT, ET=QUADRILATERAL, C=BLUE", plot(2))

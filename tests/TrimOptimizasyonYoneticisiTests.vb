@@ -3,7 +3,7 @@ Public Class TrimOptimizasyonYoneticisiTests
     Private Shared ReadOnly IsDosyalari As String() = {"PROPULSION.OUT", "PROPULSION.TMP", "PROPULSION_TRIM.OUT"}
 
     ' The numbers of one line of a work file.
-    Private Shared Function Sayilar(satir As String) As Double()
+    Friend Shared Function Sayilar(satir As String) As Double()
         Return satir.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(w) Double.Parse(w, CultureInfo.InvariantCulture)).ToArray()
     End Function
 
