@@ -10,9 +10,9 @@ Public Class Formatting
             x += "0"
         Next
         ReelSayi = Format(sayi, x)
-        ' The point ends at column IntegerPart + 1: with it at column 2, IntegerPart 3 adds two
-        ' spaces.
-        Dim xx As Integer = InStr(1, ReelSayi, ".")
+        ' The decimal separator ends at column IntegerPart + 1: with it at column 2, IntegerPart 3
+        ' adds two spaces.
+        Dim xx As Integer = InStr(1, ReelSayi, Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
         For i As Integer = 1 To (IntegerPart - xx + 1)
             ReelSayi = " " + ReelSayi
         Next
@@ -38,8 +38,7 @@ Public Class Formatting
 
     Public Shared Function Bosluk(ByVal boslukSayisi As Integer) As String
         Bosluk = ""
-        ' Counting from 0 gives boslukSayisi + 1 spaces, so Bosluk(3) returns four.
-        For i As Integer = 0 To boslukSayisi
+        For i As Integer = 1 To boslukSayisi
             Bosluk += " "
         Next
         Return Bosluk

@@ -488,14 +488,22 @@ Public Class TrimOptimizasyonYoneticisi
         For k = 1 To NTORT
 
             For j = 1 To NT
-                XX(j) = -TRIM_MIKTAR(j) * 2
+                XX(j) = -TRIM_MIKTAR(j)
                 i = i + 1
-                ZZ(j) = YY(i)
+                FNXY(k, j) = YY(i)
             Next j
 
         Next k
 
-        Call Interpolasyon.Parabolik(N, XX, ZZ, Trim_Optimum, QPCISTENEN, 2)
+        ' Each trim's QPC is taken at the present mean draught, then read at the optimum half trim.
+        For j = 1 To NT
+            For k = 1 To NTORT
+                YY(k) = FNXY(k, j)
+            Next k
+            Call Interpolasyon.Parabolik(NTORT, TORT, YY, TORT_Mevcut, ZZ(j), 2)
+        Next j
+
+        Call Interpolasyon.Parabolik(NT, XX, ZZ, Trim_Optimum, QPCISTENEN, 2)
 
         ' j selects the added component: 1 current, 2 wind, 3 sea state.
         For j = 1 To 3
@@ -516,14 +524,21 @@ Public Class TrimOptimizasyonYoneticisi
             For k = 1 To NTORT
 
                 For m = 1 To NT
-                    XX(m) = -TRIM_MIKTAR(m) * 2
+                    XX(m) = -TRIM_MIKTAR(m)
                     i = i + 1
-                    ZZ(m) = YY(i)
+                    FNXY(k, m) = YY(i)
                 Next m
 
             Next k
 
-            Call Interpolasyon.Parabolik(N, XX, ZZ, Trim_Optimum, PEISTENEN, 2)
+            For m = 1 To NT
+                For k = 1 To NTORT
+                    YY(k) = FNXY(k, m)
+                Next k
+                Call Interpolasyon.Parabolik(NTORT, TORT, YY, TORT_Mevcut, ZZ(m), 2)
+            Next m
+
+            Call Interpolasyon.Parabolik(NT, XX, ZZ, Trim_Optimum, PEISTENEN, 2)
 
             ' Component effective power divided by QPC gives its delivered power, e.g. 300 kW at
             ' QPC 0.75 gives 400 kW.
@@ -923,7 +938,8 @@ Public Class TrimOptimizasyonYoneticisi
 
                     RE_AIR = (Abs(VWIND) * XLBP) / 0.0000146
 
-                    CF_YAN = 0.074 / (RE_AIR) ^ 0.2
+                    ' No wind gives no Reynolds number and no friction.
+                    If RE_AIR > 0 Then CF_YAN = 0.074 / (RE_AIR) ^ 0.2 Else CF_YAN = 0
                     FD_RUZGAR_YANAL = (CF_YAN * 2 * YANAL_ALAN * 1.225 * 0.5 * VWIND ^ 2) / 1000
                     PE_AIR = -(FD_RUZGAR_DIK + Abs(FD_RUZGAR_YANAL)) * VWIND
                 End If

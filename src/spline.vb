@@ -83,6 +83,7 @@ Public Class Spline
 13:
         C(2, N) = 3 * C(4, N) + C(3, N) / 2 * C(2, N)
         C(4, N) = 2
+        GoTo 15
 14:
         If IBCEND - 1 < 0 Then
         ElseIf IBCEND - 1 = 0 Then
@@ -92,6 +93,7 @@ Public Class Spline
         End If
         If IBCBEG > 0 Then GoTo 12
         C(2, N) = C(4, N)
+        GoTo 17
 15:
         T = -1 / (C(4, N - 1) + 0.0000001)
 16:

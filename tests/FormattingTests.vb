@@ -17,7 +17,7 @@ Public Class FormattingTests
     End Sub
 
     <Fact>
-    Public Sub Bosluk_GivesOneMoreSpaceThanAsked()
-        Assert.Equal("    ", Formatting.Bosluk(3))
+    Public Sub Bosluk_GivesTheSpacesAsked()
+        Assert.Equal("   ", Formatting.Bosluk(3))
     End Sub
 End Class

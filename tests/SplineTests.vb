@@ -1,20 +1,25 @@
 Public Class SplineTests
 
-    <Fact>
-    Public Sub BuildSplineThenValue_GivesBackTheNodesAndFollowsACubic()
+    ' End condition 2 reads the second derivative at the last node, 24 for x³ at 4, from C(2,N);
+    ' before its mend it never returned.
+    <Theory>
+    <InlineData(0)>
+    <InlineData(2)>
+    Public Sub BuildSplineThenValue_GivesBackTheNodesAndFollowsACubic(ibcend As Integer)
         Dim tau As Single() = {0, 0, 1, 2, 3, 4}
         Dim c(4, 5) As Single
         For i As Integer = 1 To 5
             c(1, i) = tau(i) ^ 3
         Next
-        Spline.BuildSpline(5, tau, c, 0, 0)
+        c(2, 5) = 24
+        Spline.BuildSpline(5, tau, c, 0, ibcend)
         Dim y As Single
         For Each x As Single In New Single() {0, 1, 2, 3, 4}
             Spline.Value(5, x, y, tau, c)
             Assert.Equal(x ^ 3, y, 3)
         Next
         Spline.Value(5, 2.5F, y, tau, c)
-        Assert.Equal(15.625F, y, 2)
+        Assert.Equal(15.625, y, 0.005)
     End Sub
 
     <Fact>
@@ -42,5 +47,12 @@ Public Class SplineTests
         Dim kok As Object = -1
         Spline.Solve(5, x, y, f2, kok)
         Assert.Equal(beklenen, CSng(kok), 3)
+    End Sub
+
+    <Fact>
+    Public Sub Solve_OnTwoPoints_FollowsTheLine()
+        Dim kok As Object = -1
+        Spline.Solve(2, New Object() {0, 1, 2}, New Object() {0, 0, 4}, 1, kok)
+        Assert.Equal(1.25F, CSng(kok), 3)
     End Sub
 End Class

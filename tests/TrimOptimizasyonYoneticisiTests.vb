@@ -44,10 +44,15 @@ Public Class TrimOptimizasyonYoneticisiTests
     End Sub
 
     <Fact>
-    Public Sub OpenWaterTable_HasEta0FromKtJAndKq()
+    Public Sub OpenWaterTableAndDesignPoint_HaveEta0FromKtJAndKq()
         Dim yonetici As New TrimOptimizasyonYoneticisi()
         yonetici.Init()
         Dim satirlar As String() = File.ReadAllLines("PROPULSION.OUT")
+        ' The design point takes the first condition's wake at the design speed.
+        Dim deger = Function(bas As String) Double.Parse(satirlar.First(Function(s) s.StartsWith(bas)).Split("="c)(1).Trim().Split(" "c)(0), CultureInfo.InvariantCulture)
+        Dim vd As Double = deger("DIZAYN HIZI")
+        Dim wft As Double = Sayilar(File.ReadAllLines("PROPULSION_TRIM.OUT").First(Function(s) s.StartsWith(" " & vd & " ")))(3)
+        Assert.Equal(vd * 0.5144444 * (1 - wft), deger("PERVANE HIZI"), 0.0005)
         Dim i As Integer = Array.FindIndex(satirlar, Function(s) s.Contains("Eta0")) + 1
         Dim sayac As Integer = 0
         Do While satirlar(i).Trim() <> ""
@@ -64,6 +69,7 @@ Public Class TrimOptimizasyonYoneticisiTests
     <InlineData(5, 0, 1, 0.03)>
     <InlineData(5, 1, -1, 0.03)>
     <InlineData(5, 2, 0, 0.0)>
+    <InlineData(0, 1, 0, 0.0)>
     Public Sub WindAndSea_FollowBeaufortAndTheWindChoice(beaufort As Single, ruzgarEtkisi As Integer, ruzgarIsareti As Integer, denizPayi As Double)
         Dim r As Double() = Calistir(Sub(g)
                                          g.BeaufortScale = beaufort
@@ -87,6 +93,22 @@ Public Class TrimOptimizasyonYoneticisiTests
         Dim beklenen As Double = Sakin(r(sol)) + (x - sol) * (Sakin(r(sag)) - Sakin(r(sol))) / (sag - sol) - Sakin(r(12))
         Assert.Equal(isaret, Math.Sign(r(12)(14)))
         Assert.Equal(beklenen, r(12)(14), 0.5)
+    End Sub
+
+    ' At a tabulated draught, trim and speed, each added power at the optimum is that condition's
+    ' over its QPC: trim +1 m, the fourth of five, at 9.5 m, the second draught, is condition 9.
+    <Fact>
+    Public Sub TrimOptimizasyonu_TakesTheAddedPowersAtThePresentDraughtAndTheOptimumTrim()
+        Dim yonetici As New TrimOptimizasyonYoneticisi()
+        With yonetici.input
+            .Vs = 14 : .DraftAP = 9.5 : .DraftFP = 9.5 : .OptTrim = 1 : .BeaufortScale = 4 : .AkintiHizi = 0.7
+        End With
+        yonetici.Trim_Optimizasyonu()
+        Dim r As Double() = Sayilar(File.ReadAllLines("PROPULSION_TRIM.OUT").Where(Function(s) s.StartsWith(" 14 ")).ElementAt(8))
+        Dim sutun As Integer() = {0, 14, 12, 13}
+        For j As Integer = 1 To 3
+            Assert.Equal(r(sutun(j)) / r(7), yonetici.output.PD_ISTENEN(j), 0.05)
+        Next
     End Sub
 
     <Theory>
