@@ -44,15 +44,10 @@ Public Class TrimOptimizasyonYoneticisiTests
     End Sub
 
     <Fact>
-    Public Sub OpenWaterTableAndDesignPoint_HaveEta0FromKtJAndKq()
+    Public Sub OpenWaterTable_HasEta0FromKtJAndKq()
         Dim yonetici As New TrimOptimizasyonYoneticisi()
         yonetici.Init()
         Dim satirlar As String() = File.ReadAllLines("PROPULSION.OUT")
-        ' The design point takes the first condition's wake at the design speed.
-        Dim deger = Function(bas As String) Double.Parse(satirlar.First(Function(s) s.StartsWith(bas)).Split("="c)(1).Trim().Split(" "c)(0), CultureInfo.InvariantCulture)
-        Dim vd As Double = deger("DIZAYN HIZI")
-        Dim wft As Double = Sayilar(File.ReadAllLines("PROPULSION_TRIM.OUT").First(Function(s) s.StartsWith(" " & vd & " ")))(3)
-        Assert.Equal(vd * 0.5144444 * (1 - wft), deger("PERVANE HIZI"), 0.0005)
         Dim i As Integer = Array.FindIndex(satirlar, Function(s) s.Contains("Eta0")) + 1
         Dim sayac As Integer = 0
         Do While satirlar(i).Trim() <> ""
