@@ -15,7 +15,7 @@ Public Class TecplotHelper
         Dim NGrid(50, 50) As Single
         ' One row per quadrilateral element, so (NX-1)*(NY-1) may not exceed 250.
         Dim L(250, 4) As Single
-        Dim N, NPts, NNodes As Integer
+        Dim N, NPts, NElements As Integer
         Dim NPlotfile As Integer
 
         Dim Q As Char = ControlChars.Quote
@@ -47,8 +47,7 @@ Public Class TecplotHelper
                 NPlotfile = NPlotfile + 1
             Next Ix
         Next Iy
-        ' This holds the element count, which the file writes as E.
-        NNodes = NPlotfile - 1
+        NElements = NPlotfile - 1
 
         NPlotfile = FreeFile()
         FileOpen(NPlotfile, Cikis_Dosya_Adi, OpenMode.Output)
@@ -56,7 +55,7 @@ Public Class TecplotHelper
         s1 = "Title =" & Q & Title & Q
         s2 = "VARIABLES =" & Q & "Trim(m)" & Q & "," & Q & "Tort(m)" & Q & "," & Q & Variable & Q
         ' Str puts a leading space before non-negative numbers.
-        s3 = "ZONE N=" & Str(NPts) & ", " & "E=" & Str(NNodes) & ", " & "F=FEPOINT, ET=QUADRILATERAL, C=BLUE"
+        s3 = "ZONE N=" & Str(NPts) & ", " & "E=" & Str(NElements) & ", " & "F=FEPOINT, ET=QUADRILATERAL, C=BLUE"
 
         PrintLine(NPlotfile, s1)
         PrintLine(NPlotfile, s2)
@@ -70,7 +69,7 @@ Public Class TecplotHelper
             Next Ix
         Next Iy
 
-        For II = 1 To NNodes
+        For II = 1 To NElements
             WriteLine(NPlotfile, L(II, 1), L(II, 2), L(II, 3), L(II, 4))
         Next II
 
