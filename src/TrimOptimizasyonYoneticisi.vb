@@ -49,7 +49,6 @@ Public Class TrimOptimizasyonYoneticisi
     Dim XX(0 To 250) As Single
     Dim YY(0 To 250) As Single
     Dim ZZ(0 To 250) As Single
-    Dim Name_0(0 To 250) As Single
     Dim INDIS(0 To 250) As Single
     Dim INDE(0 To 250, 0 To 4) As Single
     Dim FX(0 To 250) As Single
@@ -1123,7 +1122,7 @@ Public Class TrimOptimizasyonYoneticisi
             R07 = 0.7 * (DIAM / 2.0#)
             DTOR = PI / 180
             RTOD = 180 / PI
-            BG07 = (Atan(P / (6.2831853 * R07))) * RTOD
+            BG07 = (Atan(P / (PI2 * R07))) * RTOD
 
             I = IND_DIZAYN
             V = VS(I) * 0.5144
@@ -1131,7 +1130,7 @@ Public Class TrimOptimizasyonYoneticisi
             VA = V * (1.0# - WFT(I))
 
             RPS = RPM_DESIGN / 60.0#
-            BH07 = (Atan(VA / (6.2831853 * RPS * R07))) * RTOD
+            BH07 = (Atan(VA / (PI2 * RPS * R07))) * RTOD
             FARK_DIZAYN = BG07 - BH07
 
             For I = 1 To NVS
@@ -1139,15 +1138,15 @@ Public Class TrimOptimizasyonYoneticisi
                 V = VS(I) * 0.5144
                 VA = V * (1.0# - WFT(I))
                 RPS = BOYUTLU_RPM(I) / 60.0#
-                BH07_RPM = (Atan(VA / (6.2831853 * RPS * R07))) * RTOD
-                BH07_CPP = (Atan(VA / (6.2831853 * RPM_DESIGN / 60.0# * R07))) * RTOD
+                BH07_RPM = (Atan(VA / (PI2 * RPS * R07))) * RTOD
+                BH07_CPP = (Atan(VA / (PI2 * RPM_DESIGN / 60.0# * R07))) * RTOD
 
                 ' The reference pitch angle is shifted by the difference between the advance
                 ' angles at the found RPM and at design RPM. The new P/D follows from the tangent,
                 ' and PICORVS is that P/D divided by 0.633.
                 FARK = BG07 - (BH07_RPM - BH07_CPP)
 
-                P = (Tan(FARK * DTOR) * 6.2831853 * R07) / DIAM
+                P = (Tan(FARK * DTOR) * PI2 * R07) / DIAM
 
                 PICORVS = P / PICOR07
                 PICOR_TRIM(k, I) = PICORVS
