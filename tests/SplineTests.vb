@@ -1,7 +1,6 @@
 Public Class SplineTests
 
-    ' End condition 2 reads the second derivative at the last node, 24 for x³ at 4, from C(2,N);
-    ' before its mend it never returned.
+    ' End condition 2 reads the second derivative at the last node, 24 for x³ at 4, from C(2,N).
     <Theory>
     <InlineData(0)>
     <InlineData(2)>
